@@ -1,6 +1,6 @@
 Imports System
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
 
 ''' <summary>
 ''' Menu entry that opens the hardware dashboard. IsSupporting returns True for every user and

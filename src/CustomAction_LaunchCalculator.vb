@@ -1,8 +1,8 @@
 #Region	" Imports "
 
 Imports System
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
 
 #End Region
 

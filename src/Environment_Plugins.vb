@@ -3,8 +3,8 @@
 Imports System
 Imports System.Text
 Imports System.Data
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
 
 #End Region
 

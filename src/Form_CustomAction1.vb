@@ -4,8 +4,8 @@ Imports System
 Imports System.Drawing
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
 
 #End Region
 

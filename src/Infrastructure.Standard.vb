@@ -1,7 +1,7 @@
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
-Imports ZalvaRen.Cimera.Controls.GridClasses
-Imports ZalvaRen.Cimera.UI
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
+Imports PropelSystems.Cimera.Controls.GridClasses
+Imports PropelSystems.Cimera.UI
 
 ''' <summary>
 ''' Plug-in report listing network devices with their environments, locations and hosted software in

@@ -1,8 +1,8 @@
 Imports System.Web.Mail
-Imports ZalvaRen.Utilities
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls
-Imports ZalvaRen.Cimera.UI
+Imports PropelSystems.Utilities
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls
+Imports PropelSystems.Cimera.UI
 
 
 ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Text
-Imports ZalvaRen.Cimera.Controls
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.UI
+Imports PropelSystems.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.UI
 
 ''' <summary>
 ''' Add-in action that builds one HTML report covering the selected product releases and the

@@ -1,10 +1,10 @@
-Imports ZalvaRen
-Imports ZalvaRen.Cimera.Controls
-Imports ZalvaRen.Cimera.Common
-Imports ZalvaRen.Cimera.Controls.CimeraGlobal
-Imports ZalvaRen.Utilities
-Imports ZalvaRen.Utilities.FileOperations
-Imports ZalvaRen.Utilities.StringFunctions
+Imports PropelSystems
+Imports PropelSystems.Cimera.Controls
+Imports PropelSystems.Cimera.Common
+Imports PropelSystems.Cimera.Controls.CimeraGlobal
+Imports PropelSystems.Utilities
+Imports PropelSystems.Utilities.FileOperations
+Imports PropelSystems.Utilities.StringFunctions
 
 Public Class Testing_MultipleQuery
 	Inherits CylaTotandard
@@ -122,7 +122,7 @@ Public Class Testing_MultipleQuery
 		' The type condition matches the computer type and every type descending from it in
 		' the session cache.
 		rzCITypeBlock = New Cimera.Common.QueryCondition("FLD:O$CITYPE", QueryCondition.QueryOperator.qoIncludes, Cimera.Controls.CimeraGlobal.gzSession.Cache.CITypes.GetDescendents(mcstrTYPComputer))
-		rzCIStatusBlock = New Cimera.Common.QueryCondition("FLD:O$CISTATUS", QueryCondition.QueryOperator.qoStartsWith, New Cimera.Common.Strings("STA:@QQQ,STA:@ZZZ"))
+		rzCIStatusBlock = New Cimera.Common.QueryCondition("FLD:O$CISTATUS", QueryCondition.QueryOperator.NOTINCLUSIVE, New Cimera.Common.Strings("STA:@QQQ,STA:@ZZZ"))
 		' QueryAND requires both the type and the status condition to hold.
 		rzBlocks(0) = rzCITypeBlock
 		rzBlocks(1) = rzCIStatusBlock
