@@ -31,8 +31,8 @@ Namespace Cimera.Controls
 
     Public Class ChartControl
         Inherits UserControl
-        Private ReadOnly mTitle As New Label With {.Dock = DockStyle.Top}
-        Private ReadOnly mTable As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .RowHeadersVisible = False}
+        Private ReadOnly mTitle As New Label With {.Dock = DockStyle.Top, .UseMnemonic = False}
+        Private ReadOnly mTable As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .RowHeadersVisible = False, .AllowUserToAddRows = False}
         Private mFixedLabel As String
         Private mFixedValues As String()
 

@@ -165,7 +165,7 @@ Namespace Cimera.Controls
 
         Private Shared Sub Open(ByVal data As DataTable, ByVal title As String, ByVal name As String, ByVal formTitle As String)
             Dim form As New Form_Grid With {.Text = formTitle, .Name = name, .Width = 900, .Height = 500}
-            form.Controls.Add(New DataGridView With {.Name = "Grid", .Dock = DockStyle.Fill, .DataSource = data, .ReadOnly = True,
+            form.Controls.Add(New DataGridView With {.Name = "Grid", .Dock = DockStyle.Fill, .DataSource = data, .ReadOnly = True, .AllowUserToAddRows = False,
                 .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells})
             form.Controls.Add(New Label With {.Name = "Title", .Dock = DockStyle.Top, .Text = title})
             form.Show()
