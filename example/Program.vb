@@ -4,6 +4,9 @@
 Module Program
 
     Function Main(ByVal args As String()) As Integer
+        ' -f calls Execute even when IsSupporting says False, for the plug-ins the host hides.
+        Dim force As Boolean = args.Length > 0 AndAlso args(0) = "-f"
+        If force Then args = args.Skip(1).ToArray()
         Dim plugins = GetType(CylaTo.QueryFunctions).Assembly.GetTypes().Where(Function(t) GetType(CimeraPlugIn).IsAssignableFrom(t) AndAlso Not t.IsAbstract).OrderBy(Function(t) t.Name)
         If args.Length = 0 Then
             For Each candidate As Type In plugins
@@ -29,7 +32,7 @@ Module Program
         If TypeOf plugIn Is CylaTotandard Then
             supported = plugIn.IsSupporting(user, privileges)
             Console.WriteLine("IsSupporting: " & supported)
-            If supported Then Console.WriteLine("Execute returned " & plugIn.Execute())
+            If supported OrElse force Then Console.WriteLine("Execute returned " & plugIn.Execute())
         ElseIf TypeOf plugIn Is CimeraPlugInObjectAction Then
             Dim selection As New CimeraObjects
             For Each item As CimeraObject In items.Where(Function(i) i IsNot Nothing)
@@ -37,21 +40,21 @@ Module Program
             Next
             supported = plugIn.IsSupporting(user, privileges, selection)
             Console.WriteLine("IsSupporting: " & supported)
-            If supported Then Console.WriteLine("Execute returned " & plugIn.Execute(selection))
+            If supported OrElse force Then Console.WriteLine("Execute returned " & plugIn.Execute(selection))
         ElseIf TypeOf plugIn Is CimeraPlugInCustomAction Then
             Console.WriteLine("Execute returned " & plugIn.Execute(items(0)))
         ElseIf TypeOf plugIn Is CimeraPlugInRelatedItems Then
             supported = plugIn.IsSupporting(user, privileges, items(0))
             Console.WriteLine("IsSupporting: " & supported)
             results = New LiveObjects
-            If supported Then Console.WriteLine("Execute returned " & plugIn.Execute(items(0), results))
+            If supported OrElse force Then Console.WriteLine("Execute returned " & plugIn.Execute(items(0), results))
         Else
             Dim criteria As New ValidTypeCriteria With {.CITypeID = args(2)}
             If args.Length > 3 Then criteria.CIObjType = [Enum].Parse(GetType(CIObject.CIObjectType), args(3))
             Dim status As PluginReturnStatus = plugIn.Execute(items(0), criteria, results)
             Console.WriteLine("Execute returned " & status.ToString())
         End If
-        If supported AndAlso results IsNot Nothing Then
+        If results IsNot Nothing Then
             For Each item As CIObject In results
                 Console.WriteLine("  {0} {1} ({2})", item.ObjectID, item.CIName, gzSession.Cache.ToString(item.CIType))
             Next

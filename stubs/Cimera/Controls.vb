@@ -165,10 +165,13 @@ Namespace Cimera.Controls
 
         Private Shared Sub Open(ByVal data As DataTable, ByVal title As String, ByVal name As String, ByVal formTitle As String)
             Dim form As New Form_Grid With {.Text = formTitle, .Name = name, .Width = 900, .Height = 500}
-            form.Controls.Add(New DataGridView With {.Name = "Grid", .Dock = DockStyle.Fill, .DataSource = data, .ReadOnly = True, .AllowUserToAddRows = False,
-                .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells})
-            form.Controls.Add(New Label With {.Name = "Title", .Dock = DockStyle.Top, .Text = title})
+            Dim grid As New DataGridView With {.Name = "Grid", .Dock = DockStyle.Fill, .DataSource = data, .ReadOnly = True, .AllowUserToAddRows = False}
+            grid.DefaultCellStyle.WrapMode = DataGridViewTriState.True
+            form.Controls.Add(grid)
+            form.Controls.Add(New Label With {.Name = "Title", .Dock = DockStyle.Top, .Text = title, .UseMnemonic = False})
             form.Show()
+            grid.AutoResizeColumns()
+            grid.AutoResizeRows()
         End Sub
     End Class
 
