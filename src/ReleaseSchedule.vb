@@ -14,7 +14,7 @@ Public Class ReleaseSchedule
 
     Public Overrides Function Execute() As Integer
 
-        CreateReleaseSchedule()
+        Return CreateReleaseSchedule()
 
     End Function
 

@@ -73,10 +73,14 @@ Public Class TestHost
         Return If(Directory.Exists(full), Directory.GetFiles(full), New String() {})
     End Function
 
-    ''' <summary>The one HTML report written, a line for each table row, tags left out.</summary>
+    ''' <summary>The table rows (and the text after a table) of the one HTML report written, as written.</summary>
+    Public Function ReportRows() As List(Of String)
+        Return Regex.Split(File.ReadAllText(Files("Reports").Single()), "<TR|</TABLE>", RegexOptions.IgnoreCase).Skip(1).ToList()
+    End Function
+
+    ''' <summary>The table rows of the one HTML report written, tags left out.</summary>
     Public Function ReportLines() As List(Of String)
-        Dim html As String = File.ReadAllText(Files("Reports").Single())
-        Return Regex.Split(html, "<TR", RegexOptions.IgnoreCase).Select(Function(row) Regex.Replace(Regex.Replace(row, "<[^>]*>|^[^>]*>", " "), "\s+", " ").Trim()).Where(Function(row) row <> "").ToList()
+        Return ReportRows().Select(Function(row) Regex.Replace(Regex.Replace(row, "<[^>]*>|^[^>]*>", " "), "\s+", " ").Trim()).Where(Function(row) row <> "").ToList()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
