@@ -21,7 +21,7 @@ Public Class TestHost
     ''' <summary>Answers for the next modal windows, in order: a string fills an input box and
     ''' presses OK, Nothing presses Cancel, an Action(Of Form) does what it says.</summary>
     Public Sub Answers(ByVal ParamArray values() As Object)
-        For Each value As Object In values
+        For Each value As Object In If(values, {Nothing})
             mAnswers.Enqueue(value)
         Next
     End Sub
