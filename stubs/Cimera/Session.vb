@@ -247,8 +247,9 @@ Namespace Cimera.Common
             Return err
         End Function
 
-        Private Shared Function Found(ByVal results As LiveObjects, ByVal err As ErrorInfo) As Integer
-            If results.Count = 0 Then Return err.Fail(1, "No items were found")
+        ''' <summary>1 when neither the call nor its related queries found anything, else 0.</summary>
+        Private Shared Function Found(ByVal results As LiveObjects, ByVal related As RelatedQueryParametersCollection, ByVal err As ErrorInfo) As Integer
+            If results.Count = 0 AndAlso (related Is Nothing OrElse related.All(Function(e) e.RelatedQueryResults.Count = 0)) Then Return err.Fail(1, "No items were found")
             Return err.Fail(0, "")
         End Function
 
@@ -263,7 +264,7 @@ Namespace Cimera.Common
                 If IsKind(search.ObjectType, ci) AndAlso (search.Block Is Nothing OrElse search.Block.Matches(Function(k) ci.Fields.Value(k), Me)) Then results.Add(ci)
             Next
             RunRelated(results, related)
-            Return Found(results, err)
+            Return Found(results, related, err)
         End Function
 
         Public Function GetItems(ByVal search As CIQuery, ByVal related As RelatedQueryParametersCollection, ByRef results As LiveObjects, ByVal unused As Object, ByRef err As ErrorInfo) As Integer
@@ -278,7 +279,7 @@ Namespace Cimera.Common
                 results.Add(Items(id))
             Next
             RunRelated(results, related)
-            Return Found(results, err)
+            Return Found(results, related, err)
         End Function
 
         ''' <summary>Runs each related entry in turn; an entry that asks for it keeps the base
