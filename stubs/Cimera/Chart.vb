@@ -16,7 +16,6 @@ Namespace Cimera.Controls
         End Enum
 
         Public Enum eColorModel_ModelStyle
-            Standard
             Custom
         End Enum
 

@@ -196,13 +196,11 @@ Namespace Cimera.Controls
         Inherits CimeraForm
 
         Public Enum DisplayMode
-            [Single]
             Multi
         End Enum
 
         Public Enum eSelectType
             STEM
-            VERSION
         End Enum
 
         Public Enum eListType
@@ -212,8 +210,7 @@ Namespace Cimera.Controls
         Public Shared Sub DisplayModal(ByVal mode As DisplayMode, ByVal selectType As eSelectType, ByVal listType As eListType, ByVal condition1 As QueryBlock, ByVal condition2 As QueryBlock, ByVal typeId As String, ByVal unused1 As Object, ByVal unused2 As String, ByVal prompt As String, ByVal unused3 As String, ByVal name As String, ByVal unused4 As Boolean, ByRef selected As LiveObjects, ByVal unused5 As Object)
             Dim found As LiveObjects = Nothing
             gzSession.Query(New CIQuery(CIObject.CIObjectType.Live, ge_CIDetail.None, , , New QueryAND(condition1, condition2)), found, Nothing)
-            Dim list As New ListBox With {.Name = "List", .Dock = DockStyle.Fill, .DisplayMember = "Text",
-                .SelectionMode = If(mode = DisplayMode.Multi, SelectionMode.MultiExtended, SelectionMode.One)}
+            Dim list As New ListBox With {.Name = "List", .Dock = DockStyle.Fill, .DisplayMember = "Text", .SelectionMode = SelectionMode.MultiExtended}
             For Each item As CIObject In found
                 list.Items.Add(New With {Key .Text = gzSession.Cache.ToString(item.ObjectID), Key .Item = item})
             Next
