@@ -77,12 +77,13 @@ Namespace Cimera.Common
         ''' <summary>The type and every type below it.</summary>
         Public Function GetDescendents(ByVal id As String) As KeyList
             Dim found As New KeyList(id)
-            For index As Integer = 0 To Integer.MaxValue
-                If index >= found.Count Then Exit For
+            Dim index As Integer = 0
+            While index < found.Count
                 For Each child As ItemType In mSession.Types.Values
                     If child.Parent = found(index) Then found.AddIfNotPresent(child.ID)
                 Next
-            Next
+                index += 1
+            End While
             Return found
         End Function
 
