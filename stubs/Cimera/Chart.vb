@@ -100,18 +100,19 @@ Namespace Cimera.Controls
         Private Function Values(ByVal label As String, ByVal item As CIObject) As IEnumerable(Of String)
             If Not gzSession.Labels.ContainsKey(label) Then Throw New ArgumentException("The data file defines no chart label '" & label & "'")
             Dim key As String = gzSession.Labels(label)
+            Dim value As String = item.Fields.Value(key)
             Dim found As New List(Of String)
             If key.StartsWith("VLK:", StringComparison.OrdinalIgnoreCase) Then
                 found.AddRange(gzSession.LinkTargets(item.ObjectID, key).Select(Function(id) gzSession.Cache.ToString(id)))
-            ElseIf gzSession.DateLabels.Contains(label) AndAlso item.Fields.Value(key) <> "" Then
-                Dim day As Date = Date.Parse(item.Fields.Value(key), Globalization.CultureInfo.InvariantCulture)
+            ElseIf gzSession.DateLabels.Contains(label) AndAlso value <> "" Then
+                Dim day As Date = Date.Parse(value, Globalization.CultureInfo.InvariantCulture)
                 If DateGroupingPeriod = CimeraCommonFunctions.eDateGroupingPeriod.HalfYearly Then
                     found.Add(day.Year & " H" & ((day.Month - 1) \ 6 + 1))
                 Else
                     found.Add(day.Year & " Q" & ((day.Month - 1) \ 3 + 1))
                 End If
-            ElseIf item.Fields.Value(key) <> "" Then
-                found.Add(gzSession.Cache.ToString(item.Fields.Value(key)))
+            ElseIf value <> "" Then
+                found.Add(gzSession.Cache.ToString(value))
             End If
             If found.Count = 0 Then found.Add("(none)")
             Return found
