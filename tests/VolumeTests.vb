@@ -62,6 +62,16 @@ Public Class VolumeTests
     End Sub
 
     <Fact>
+    Public Sub MultipleQuery_ANonNumericCountSaysSoThenShowsTheErrorWindow()
+        mHost.Answers("abc")
+
+        Assert.Equal(0, New Testing_MultipleQuery().Execute())
+
+        Assert.Equal({"Must be numeric"}, mHost.Messages)
+        Assert.Single(mHost.Windows(Of Form_ErrorDisplay)())
+    End Sub
+
+    <Fact>
     Public Sub MultipleQuery_CancelOnTheProgressWindowStopsEarly_KeepingTheLinesSoFar()
         Dim cancel As New Timer With {.Interval = 200}
         AddHandler cancel.Tick, Sub()

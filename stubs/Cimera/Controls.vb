@@ -126,6 +126,7 @@ Namespace Cimera.Controls
         Inherits CimeraForm
 
         Public Shared Sub Display(ByVal err As ErrorInfo)
+            If err Is Nothing Then err = New ErrorInfo
             Dim text As String = "Return code " & err.RC & ": " & err.Message
             Console.Error.WriteLine(text)
             Dim form As New Form_ErrorDisplay With {.Text = "Error", .Width = 500, .Height = 200}
