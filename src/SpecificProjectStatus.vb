@@ -211,6 +211,7 @@ Public Class SpecificProjectStatus
             For Each lstrId As String In lzRiskLinks
                 Dim lzRisk As NonVersionableCI
                 lzRisk = lzProjects.GetNonVersionableCI(lstrId)
+                If lzRisk Is Nothing Then Continue For
                 Dim lstrRiskImpactTIME As String
                 lstrRiskImpactTIME = ""
                 If lzRisk.Fields.Exists("FLD:A@RISKIMPACTTIME") = True Then

@@ -35,6 +35,15 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub SpecificProjectStatus_ARiskNotOpenAddsNothingToTheColourButIsCounted()
+        mHost.Item("CI:271").Fields("FLD:O$CISTATUS").Value = "STA:@5"
+
+        Assert.Equal(0, New SpecificProjectStatus().Execute(mHost.Selection("CI:261")))
+
+        Assert.Contains("<td bgcolor=#FF0000><font color=#FFFFFF>Red</font></td><td bgcolor=#00FF00>2</td><TD>2</TD>", ProjectRow("PRJ-261"))
+    End Sub
+
+    <Fact>
     Public Sub SpecificProjectStatus_IsSupportingOnlyANonEmptySelectionOfProjects()
         Dim plugIn As New SpecificProjectStatus
         Assert.True(plugIn.IsSupporting(New User, New MemberPrivileges, mHost.Selection("CI:261", "CI:267")))
