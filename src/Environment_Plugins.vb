@@ -86,7 +86,7 @@ Public Class SpecificEnvironmentCompositionReport
         rzHTML.Append("Environment '" & lsEnvironmentName & "'" & vbCrLf)
         rzHTML.Append("</STRONG></TD></TR>")
         rzHTML.Append("<TR><TD>")
-        rzHTML.Append("Owner: " & CimeraGlobal.gzSession.Cache.ToString(rzEnvCI.Fields("FLD:O$CIOWNER").Value) & "'" & vbCrLf)
+        rzHTML.Append("Owner: " & CimeraGlobal.gzSession.Cache.ToString(rzEnvCI.Fields("FLD:O$CIOWNER").Value) & vbCrLf)
         rzHTML.Append("</TD></TR>")
         ' A 50-wide empty cell indents the device rows. These nested tables are closed by the
         ' final Append.

@@ -82,10 +82,11 @@ Partial Public Class Form_CustomAction1
         Try
 
             ' Start using process object
-            Dim prc As New System.Diagnostics.Process()
-            prc.StartInfo.FileName = exeName
-            ' Start the process
-            prc.Start()
+            Using prc As New System.Diagnostics.Process()
+                prc.StartInfo.FileName = exeName
+                ' Start the process
+                prc.Start()
+            End Using
 
         Catch ex As Exception
             Form_ErrorDisplay.Display(CimeraError.CIM001(ex))

@@ -92,9 +92,9 @@ Public Class Form_Dashboard_IT_Dev2
         qbTYP_ERPR = New QueryCondition("FLD:O$CITYPE", QueryCondition.QueryOperator.qInList, New Strings("TYP:@ER,TYP:@PR"))
         qbSTA_OS = New QueryCondition("FLD:O$CISTATUS", QueryCondition.QueryOperator.qNotInList, New Strings("STA:@5,STA:@9")) ' Methodically want to find all subs.... ***
 
-        ' Unlike the problem query, this reads all snapshots rather than live objects only, with
-        ' its own detail flags for each part.
-        Return New CIQuery(CIObject.CIObjectType.All_Snapshots, ge_CIDetail.Load_CI_Details_Full, ge_CIDetail.Load_CI_Details_Full, ge_CIDetail.Load_CI_Details_FK_Only, New QueryAND(qbTYP_ERPR, qbSTA_OS))
+        ' Like the problem query, this reads live objects only, with its own detail flags for each
+        ' part.
+        Return New CIQuery(CIObject.CIObjectType.Live, ge_CIDetail.Load_CI_Details_Full, ge_CIDetail.Load_CI_Details_Full, ge_CIDetail.Load_CI_Details_FK_Only, New QueryAND(qbTYP_ERPR, qbSTA_OS))
 
     End Function
 

@@ -97,7 +97,7 @@ Public Class Form_Dashboard_IT_Dev3
 
     '  Get active Projects (not QQQ or ZZZ state)
     Dim ProjectCondition As New QueryCondition("FLD:O$CITYPE", QueryCondition.QueryOperator.EQUALS, "TYP:@PROJECT")
-    Dim StatusCondition1 As New QueryCondition("FLD:O$CISTATUS", QueryCondition.QueryOperator.NOTINCLUSIVE, New Strings("STA:@6,STA:@35"))
+    Dim StatusCondition1 As New QueryCondition("FLD:O$CISTATUS", QueryCondition.QueryOperator.NOTINCLUSIVE, New Strings("STA:@QQQ,STA:@ZZZ"))
 
     Return New CIQuery(CIObject.CIObjectType.CustomerOrInternal, ge_CIDetail.CIObjectWithGeneralInfo_Many, ge_CIDetail.Blank, ge_CIDetail.RelatedObject, New QueryAND(ProjectCondition, StatusCondition1))
 

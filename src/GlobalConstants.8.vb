@@ -15,7 +15,7 @@ Partial Friend Module GlobalConstants
     Public Const gcstr_FLD_PersonExternal_person_address As String = "FLD:A@PERSON_ADDRESS"
     Public Const gcstr_FLD_PersonExternal_person_postcode As String = "FLD:A@PERSON_POSTCODE"
     Public Const gcstr_FLD_PersonExternal_person_phoneno As String = "FLD:A@PERSON_PHONENO"
-    Public Const gcstr_FLD_PersonExternal_person_phoneNoOther As String = "FLD:AFLD:A@PERSON_PHONENO2"
+    Public Const gcstr_FLD_PersonExternal_person_phoneNoOther As String = "FLD:A@PERSON_PHONENO2"
     Public Const gcstr_FLD_PersonExternal_person_phoneNoOtherDesc As String = "FLD:APERSON_PHONENO2DESC"
     Public Const gcstr_FLD_PersonExternal_person_mobile As String = "FLD:A@PERSON_MOBILE"
     Public Const gcstr_FLD_PersonExternal_person_email1 As String = "FLD:A@PERSON_EMAIL1"

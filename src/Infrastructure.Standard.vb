@@ -31,7 +31,7 @@ Public Class InfrastructureReport_Standard
 	End Property
 
 	Public Overrides Function Execute() As Integer
-		InfrastructureReport()
+		Return InfrastructureReport()
 	End Function
 
 	''' <summary>

@@ -14,7 +14,7 @@ Public Class InfrastructureReport_ObjectAction
 
     ''' <summary>
     ''' This passes the IDs of all selected objects, in selection order, to the standard
-    ''' infrastructure report and always returns 0.
+    ''' infrastructure report and returns its code.
     ''' </summary>
     Public Overloads Overrides Function Execute(ByVal rzCimeraObjects As CimeraObjects) As Integer
 
@@ -23,8 +23,7 @@ Public Class InfrastructureReport_ObjectAction
             zNVCIs.Add(rzCimeraObjects.Item(iIndex).ObjectID)
         Next
 
-        InfrastructureReport_Standard.InfrastructureReport(zNVCIs)
-        Return 0
+        Return InfrastructureReport_Standard.InfrastructureReport(zNVCIs)
 
     End Function
 

@@ -136,8 +136,9 @@ Public Class SendEmailFromTemplate
 
             Return PROC_SUCCESSFUL
         Catch ex As Exception
-            ' Any exception is shown in a message box rather than passed to the caller.
+            ' Any exception is shown in a message box and the action ends as failed.
             MsgBox(ex.ToString)
+            Return PROC_FAILURE
         Finally
             ' Finally runs on every exit, including the early returns inside the loop, so the
             ' progress form is always closed.
@@ -204,6 +205,7 @@ Public Class SendEmailFromTemplate
         Dim zstrSuffix As String
         Dim zstrFieldID As String
         Dim zstrAlias As String
+        Dim zstrMerged As String = ""
 
         Do
             zstrStartMaterial = ""
@@ -220,8 +222,8 @@ Public Class SendEmailFromTemplate
                         "", "", "", "", "", "", "", "", "", "", "", "")
 
             ' An empty id means no placeholder is left; this is the only way out of the loop.
-            ' Each pass rescans the rebuilt body from the start, so text inserted from a field
-            ' is parsed again.
+            ' Each pass scans only the text after the last placeholder, so text inserted from a
+            ' field is not parsed again.
             If zstrFieldID <> "" Then
                 ' The "FLD:" marker was consumed as a delimiter, so it is put back before the
                 ' field lookup.
@@ -233,15 +235,15 @@ Public Class SendEmailFromTemplate
             ' A field the item lacks falls back to the alias written in the template, so no
             ' placeholder is left in the sent text.
             If zCINVItem.Fields.Exists(zstrFieldID) Then
-                zstrBody = zstrStartMaterial & _
-                            zCINVItem.Fields.Item(zstrFieldID).Value & _
-                            zstrSuffix
+                zstrMerged = zstrMerged & zstrStartMaterial & _
+                            zCINVItem.Fields.Item(zstrFieldID).Value
             Else
-                zstrBody = zstrStartMaterial & _
-                            zstrAlias & _
-                            zstrSuffix
+                zstrMerged = zstrMerged & zstrStartMaterial & _
+                            zstrAlias
             End If
+            zstrBody = zstrSuffix
         Loop
+        zstrBody = zstrMerged & zstrBody
 
         zEmailCI.Fields(mcstrFLDEmailFrom).Value = zstrFrom
         zEmailCI.Fields(mcstrFLDEmailTo).Value = zstrTo

@@ -163,6 +163,8 @@ Public Class SpecificProjectStatus
         Dim lintHighestRisk As Integer
         Dim lintRiskImpact As Integer
         Dim lintRiskProbability As Integer
+        Dim lintOpenRisks As Integer
+        Dim lintOpenIssues As Integer
 
         For Each lzProject In rzProjectCIs
             lzErrorInfo = New ErrorInfo()
@@ -205,6 +207,7 @@ Public Class SpecificProjectStatus
 
 
             lintHighestRisk = 0
+            lintOpenRisks = 0
 
             Dim lzRiskLinks As Strings
             lzRiskLinks = lzResultCI.LinkSets.GetLinkTargets("VLK:@PROJECT_HAS_RISK:F")
@@ -212,6 +215,7 @@ Public Class SpecificProjectStatus
                 Dim lzRisk As NonVersionableCI
                 lzRisk = lzProjects.GetNonVersionableCI(lstrId)
                 If lzRisk Is Nothing Then Continue For
+                lintOpenRisks += 1
                 Dim lstrRiskImpactTIME As String
                 lstrRiskImpactTIME = ""
                 If lzRisk.Fields.Exists("FLD:A@RISKIMPACTTIME") = True Then
@@ -255,16 +259,20 @@ Public Class SpecificProjectStatus
             ' with no risks scores 0 and shows a green 0.
             Select Case lintHighestRisk
                 Case 0, 1, 2, 3
-                    ' The number shown is every risk link on the project, while the colour comes
-                    ' only from the scores above.
-                    lstrLog.Append("<td bgcolor=#00FF00>" & lzRiskLinks.Count & "</td>")
+                    ' The number shown is the project's open risks, while the colour comes only
+                    ' from the scores above.
+                    lstrLog.Append("<td bgcolor=#00FF00>" & lintOpenRisks & "</td>")
                 Case 4
-                    lstrLog.Append("<td bgcolor=#FEC602>" & lzRiskLinks.Count & "</td>")
+                    lstrLog.Append("<td bgcolor=#FEC602>" & lintOpenRisks & "</td>")
                 Case 5, 6
-                    lstrLog.Append("<td bgcolor=#FF0000><font color=#FFFFFF>" & lzRiskLinks.Count & "</font></td>")
+                    lstrLog.Append("<td bgcolor=#FF0000><font color=#FFFFFF>" & lintOpenRisks & "</font></td>")
             End Select
-            ' Counts every issue link on the project, whatever its status.
-            lstrLog.Append("<TD>" & lzResultCI.LinkSets.GetLinkTargets("VLK:@PROJECT_HAS_ISSUE:F").Count & "</TD>")
+            ' Counts the issue links whose issue is among the open ones fetched above.
+            lintOpenIssues = 0
+            For Each lstrId As String In lzResultCI.LinkSets.GetLinkTargets("VLK:@PROJECT_HAS_ISSUE:F")
+                If lzProjects.GetNonVersionableCI(lstrId) IsNot Nothing Then lintOpenIssues += 1
+            Next
+            lstrLog.Append("<TD>" & lintOpenIssues & "</TD>")
             lstrLog.Append("</TR>")
 
         Next

@@ -126,7 +126,7 @@ Public Class SpecificReleaseBreakdown
         rzHTML.Append(gzSession.Cache.ToString(rzRelCIV.Fields("FLD:O$CISTATUS").Value) & "<br>" & vbCrLf)
         rzHTML.Append("</TD></TR>")
 
-        rzHTML.Append("</TABLE></TD><TR>")
+        rzHTML.Append("</TABLE></TD></TR>")
 
         Dim intRet As Integer
         Dim zstrLinksFromRelease As String

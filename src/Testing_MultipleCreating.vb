@@ -37,6 +37,7 @@ Public Class Testing_MultipleCreating
            If lzErr IsNot Nothing AndAlso (RC > 0 Or lzErr.RC > 0) Then
                PropelSystems.Cimera.Controls.Form_ErrorDisplay.Display(lzErr)
            End If
+           Return RC
        End Function
 
        Public Function CreateAndLinkThePersonsAndCompanies(ByRef rzErr As ErrorInfo) As Integer

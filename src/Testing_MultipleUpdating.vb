@@ -34,6 +34,7 @@ Public Class Testing_MultipleUpdating
         If RC > 0 Then
             PropelSystems.Cimera.Controls.Form_ErrorDisplay.Display(lzErr)
         End If
+        Return RC
     End Function
 
     Public Function UpdateEveryComputer(ByRef rzErr As ErrorInfo) As Integer

@@ -37,6 +37,7 @@ Public Class Testing_MultipleQuery
 
 		lngReturn = QueryForAllComputers(rzErr)
 		If lngReturn > 0 Then Form_ErrorDisplay.Display(rzErr)
+		Return lngReturn
 
 	End Function
 
@@ -165,6 +166,7 @@ Public Class Testing_MultipleGet
 
 		lngReturn = GetItem(rzErr)
 		If lngReturn > 0 Then Form_ErrorDisplay.Display(rzErr)
+		Return lngReturn
 
 	End Function
 

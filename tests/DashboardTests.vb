@@ -29,10 +29,12 @@ Public Class DashboardTests
     End Sub
 
     <Fact>
-    Public Sub ProjectDashboard_CountsProjectsByRagInRedAmberGreenOrder()
+    Public Sub ProjectDashboard_CountsProjectsNotClosedByRagInRedAmberGreenOrder()
+        mHost.Item("CI:265").Fields("FLD:O$CISTATUS").Value = "STA:@ZZZ"
+
         Assert.Equal(0, New CimeraDashboard_IT_Dev_PlugIn3().Execute())
 
-        Assert.Equal({"Red 1", "Amber 1", "Green 1"}, Counts(Of Form_Dashboard_IT_Dev3)("ChartProjects_RAG"))
+        Assert.Equal({"Red 1", "Amber 1", "Green 2"}, Counts(Of Form_Dashboard_IT_Dev3)("ChartProjects_RAG"))
     End Sub
 
     <Fact>
@@ -41,7 +43,7 @@ Public Class DashboardTests
 
         Call New CimeraDashboard_IT_Dev_PlugIn3().Execute()
 
-        Assert.Equal({"Red 1", "Amber 0", "Green 1"}, Counts(Of Form_Dashboard_IT_Dev3)("ChartProjects_RAG"))
+        Assert.Equal({"Red 2", "Amber 0", "Green 2"}, Counts(Of Form_Dashboard_IT_Dev3)("ChartProjects_RAG"))
     End Sub
 
     <Fact>

@@ -56,11 +56,11 @@ Public Class EmailTests
     End Sub
 
     <Fact>
-    Public Sub CreateEmail_MergesAFieldPresentOrElseTheAlias_AndAPlaceholderAFieldHolds()
+    Public Sub CreateEmail_MergesAFieldPresentOrElseTheAlias_AndLeavesAPlaceholderAFieldHoldsAsText()
         mHost.Item(Template).Fields("FLD:TEMAIL_TEMPLATE_BODY").Value = "#FLD:APERSONSALUTATION#Sir#|#FLD:A@NOTHERE#friend#|#FLD:A$CINAME#x#"
         mHost.Item("CI:222").Fields("FLD:APERSONSALUTATION").Value = "Dear #FLD:A@PERSON_EMAIL1#someone#"
 
-        Assert.Equal("Dear andy@acme.example|friend|Andy Adams", Merge("CI:222").Fields("FLD:TEMAIL_BODY").Value)
+        Assert.Equal("Dear #FLD:A@PERSON_EMAIL1#someone#|friend|Andy Adams", Merge("CI:222").Fields("FLD:TEMAIL_BODY").Value)
     End Sub
 
     <Fact>

@@ -13,13 +13,13 @@ Public Class EnvironmentTests
 
         Dim lines As List(Of String) = mHost.ReportLines()
         Dim production As Integer = lines.IndexOf("Environment 'Production'")
-        Assert.Equal({"Environment 'Production'", "Owner: Carol Chen'", "PC-LON-01", "Office Suite 2024", "Office Suite 2025", "Payroll 1.0",
+        Assert.Equal({"Environment 'Production'", "Owner: Carol Chen", "PC-LON-01", "Office Suite 2024", "Office Suite 2025", "Payroll 1.0",
                       "SRV-LDS-01", "Payroll 1.0", "Payroll 1.1", "RTR-LDS-01",
                       "All software installed in Environment 'Production' (4 items)", "Office Suite 2024", "Office Suite 2025", "Payroll 1.0", "Payroll 1.1"},
                      lines.Skip(production).Take(15))
-        Assert.Equal({"Environment 'Test'", "Owner: Bob Builder'", "PC-LON-01", "Office Suite 2024", "Office Suite 2025", "Payroll 1.0", "LAP-01", "None",
+        Assert.Equal({"Environment 'Test'", "Owner: Bob Builder", "PC-LON-01", "Office Suite 2024", "Office Suite 2025", "Payroll 1.0", "LAP-01", "None",
                       "All software installed in Environment 'Test' (3 items)"}, lines.Skip(production + 15).Take(9))
-        Assert.Equal({"Environment 'Disaster Recovery'", "Owner: Alice Admin'", "There are no devices in this environment"}, lines.Skip(production + 27).Take(3))
+        Assert.Equal({"Environment 'Disaster Recovery'", "Owner: Alice Admin", "There are no devices in this environment"}, lines.Skip(production + 27).Take(3))
     End Sub
 
     <Fact>

@@ -19,7 +19,7 @@ Public Class ReportTests
         Assert.Equal(0, New ProjectStatus().Execute())
 
         Assert.Equal({"Project ID Title Status Project Manager RAG Assessment Open Risks Current Issues",
-                      "PRJ-261 Data centre move Define Carol Chen Red 2 2", "PRJ-262 CRM upgrade Develop Alice Admin Amber 1 1",
+                      "PRJ-261 Data centre move Define Carol Chen Red 2 2", "PRJ-262 CRM upgrade Develop Alice Admin Amber 1 0",
                       "PRJ-263 Intranet refresh Develop Bob Builder Green 1 0"}, mHost.ReportLines().Take(4))
         ' Worst scores: 5 (High + Medium) is red, 4 (Low + High) amber, 3 (Medium + Low) green.
         Assert.Contains("<td bgcolor=#FF0000><font color=#FFFFFF>2</font></td>", ProjectRow("PRJ-261"))
@@ -31,16 +31,16 @@ Public Class ReportTests
     Public Sub SpecificProjectStatus_ReportsTheSelectedProjects()
         Assert.Equal(0, New SpecificProjectStatus().Execute(mHost.Selection("CI:265", "CI:262")))
 
-        Assert.Equal({"PRJ-265 Office fit-out Open Alice Admin Red 1 0", "PRJ-262 CRM upgrade Develop Alice Admin Amber 1 1"}, mHost.ReportLines().Skip(1).Take(2))
+        Assert.Equal({"PRJ-265 Office fit-out Open Alice Admin Red 1 0", "PRJ-262 CRM upgrade Develop Alice Admin Amber 1 0"}, mHost.ReportLines().Skip(1).Take(2))
     End Sub
 
     <Fact>
-    Public Sub SpecificProjectStatus_ARiskNotOpenAddsNothingToTheColourButIsCounted()
+    Public Sub SpecificProjectStatus_ARiskNotOpenAddsNothingToTheColourOrTheCount()
         mHost.Item("CI:271").Fields("FLD:O$CISTATUS").Value = "STA:@5"
 
         Assert.Equal(0, New SpecificProjectStatus().Execute(mHost.Selection("CI:261")))
 
-        Assert.Contains("<td bgcolor=#FF0000><font color=#FFFFFF>Red</font></td><td bgcolor=#00FF00>2</td><TD>2</TD>", ProjectRow("PRJ-261"))
+        Assert.Contains("<td bgcolor=#FF0000><font color=#FFFFFF>Red</font></td><td bgcolor=#00FF00>1</td><TD>2</TD>", ProjectRow("PRJ-261"))
     End Sub
 
     <Fact>

@@ -65,7 +65,7 @@ Public Class VolumeTests
     Public Sub MultipleQuery_ANonNumericCountSaysSoThenShowsTheErrorWindow()
         mHost.Answers("abc")
 
-        Assert.Equal(0, New Testing_MultipleQuery().Execute())
+        Assert.Equal(8, New Testing_MultipleQuery().Execute())
 
         Assert.Equal({"Must be numeric"}, mHost.Messages)
         Assert.Single(mHost.Windows(Of Form_ErrorDisplay)())
