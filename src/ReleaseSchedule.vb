@@ -25,16 +25,16 @@ Public Class ReleaseSchedule
     Public Shared Function CreateReleaseSchedule() As Integer
         'Changed so that the Product Versions are now sorted by Release Date
 
-        Dim rzQuery As CIQuery
+        Dim lzQuery As CIQuery
 
         Dim lzHTMLReport As New HTMLReport()
 
-        Dim lintNumberOfLoops As Integer
+        Dim lintWeeks As Integer
         Dim lstrMessage As String
-        Dim lstrAge As Date 'ReleaseDate in format 2009-12-11 - can't be compared as string
-        Dim lstrLastAge As String
+        Dim ldtLastReleaseDate As Date 'ReleaseDate in format 2009-12-11 - can't be compared as string
+        Dim lstrWeeks As String
 
-        Dim lstrCIReleaseDate As Date
+        Dim ldtReleaseDate As Date
 
         Dim lintReturn As Integer
         Dim lzErrorInfo As ErrorInfo
@@ -48,33 +48,31 @@ Public Class ReleaseSchedule
         Dim lstrDateRange As String
 
         lstrMessage = "Produce a Release Schedule for all Products which have a Release Date coming up in the specified number of weeks time." & vbNewLine & "Put 0 weeks for all Products." & vbNewLine & vbNewLine & "How many weeks?" & vbNewLine & vbNewLine
-        lstrLastAge = InputBox(lstrMessage, "Release Schedule", "0")
+        lstrWeeks = InputBox(lstrMessage, "Release Schedule", "0")
 
         ' Keeps prompting until the input is numeric. An empty reply (Cancel or a blank entry)
         ' leaves the loop and is treated as a cancel below.
-        While lstrLastAge <> ""
-            If IsNumeric(lstrLastAge) = True Then
+        While lstrWeeks <> ""
+            If IsNumeric(lstrWeeks) = True Then
                 Exit While
             Else
-                lstrLastAge = InputBox(lstrMessage, "Release Schedule", "0")
+                lstrWeeks = InputBox(lstrMessage, "Release Schedule", "0")
             End If
         End While
-        If lstrLastAge = "" Then
-            lintReturn = 4
-            Return lintReturn
+        If lstrWeeks = "" Then
+            Return 4
         End If
         ' CInt rounds fractions to the nearest even number, so "2.5" gives 2 weeks. A number
         ' outside the Integer range throws here.
-        lintNumberOfLoops = CInt(lstrLastAge)
+        lintWeeks = CInt(lstrWeeks)
 
-        If lintNumberOfLoops < 0 Then
-            lintReturn = 4
-            Return lintReturn
+        If lintWeeks < 0 Then
+            Return 4
         End If
 
         ' Zero means no date limit. The fixed bounds are far enough apart to take in every release
         ' date.
-        If lintNumberOfLoops = 0 Then
+        If lintWeeks = 0 Then
             lzDateFrom = New CimeraDate("1900-01-01")
             lzDateTo = New CimeraDate("2900-01-01")
             lstrDateRange = "all dates"
@@ -82,42 +80,41 @@ Public Class ReleaseSchedule
             lzDateFrom = New CimeraDate(Today)
             ' The window starts today. The end bound is excluded by the LessThan condition, so 3
             ' weeks gives AddDays(21), and releases on that 21st day are left out.
-            lzDateTo = New CimeraDate(Today.AddDays(lintNumberOfLoops * 7))
-            If lintNumberOfLoops = 1 Then
+            lzDateTo = New CimeraDate(Today.AddDays(lintWeeks * 7))
+            If lintWeeks = 1 Then
                 lstrDateRange = "next week"
             Else
-                lstrDateRange = "next " & lintNumberOfLoops & " weeks"
+                lstrDateRange = "next " & lintWeeks & " weeks"
             End If
         End If
         lzHTMLReport.Title = "Release Schedule for " & lstrDateRange
 
         lstrLog.Append("<TABLE WIDTH=100% BORDER=0>")
 
-        Dim lzProductNotFuture_QueryCondition As QueryCondition
-        Dim lzProductReleaseDateBefore_QueryCondition As QueryCondition
-        Dim lzProductReleaseDateNotBefore_QueryCondition As QueryCondition
+        Dim lzProduct_QueryCondition As QueryCondition
+        Dim lzProductReleaseDateFrom_QueryCondition As QueryCondition
+        Dim lzProductReleaseDateTo_QueryCondition As QueryCondition
 
 
-        lzProductNotFuture_QueryCondition = New QueryCondition("FLD:O$CITYPE", QueryCondition.QueryOperator.Equals, "TYP:@PRODUCT")
-        lzProductReleaseDateBefore_QueryCondition = New QueryCondition(mcstrProductReleaseDate, QueryCondition.QueryOperator.GreaterOrEqual, lzDateFrom.ToString)
-        lzProductReleaseDateNotBefore_QueryCondition = New QueryCondition(mcstrProductReleaseDate, QueryCondition.QueryOperator.LessThan, lzDateTo.ToString)
+        lzProduct_QueryCondition = New QueryCondition("FLD:O$CITYPE", QueryCondition.QueryOperator.Equals, "TYP:@PRODUCT")
+        lzProductReleaseDateFrom_QueryCondition = New QueryCondition(mcstrProductReleaseDate, QueryCondition.QueryOperator.GreaterOrEqual, lzDateFrom.ToString)
+        lzProductReleaseDateTo_QueryCondition = New QueryCondition(mcstrProductReleaseDate, QueryCondition.QueryOperator.LessThan, lzDateTo.ToString)
 
-        rzQuery = New CIQuery(CIObject.CIObjectType.VersionableCI, _
+        lzQuery = New CIQuery(CIObject.CIObjectType.VersionableCI, _
                               ge_CIDetail.None, _
                               ge_CIDetail.Links, _
                               ge_CIDetail.Basic, _
-                              New QueryAND(lzProductNotFuture_QueryCondition, lzProductReleaseDateBefore_QueryCondition, lzProductReleaseDateNotBefore_QueryCondition))
+                              New QueryAND(lzProduct_QueryCondition, lzProductReleaseDateFrom_QueryCondition, lzProductReleaseDateTo_QueryCondition))
 
         lzErrorInfo = New ErrorInfo()
 
-        lintReturn = gzSession.Query(rzQuery, lzReleaseList, lzErrorInfo)
+        lintReturn = gzSession.Query(lzQuery, lzReleaseList, lzErrorInfo)
         ' Any code above OK is shown to the user. Only codes above Warning stop the run, so a
         ' warning still produces a report from whatever came back.
         If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.OK Then
             PropelSystems.Cimera.Controls.Form_ErrorDisplay.Display(lzErrorInfo)
             If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.Warning Then
-                lintReturn = 12
-                Return lintReturn
+                Return 12
             End If
         End If
 
@@ -133,22 +130,21 @@ Public Class ReleaseSchedule
         lzKeyedCollection.SortByKey(KeyedCollectionBase.ge_CollectionKeyType.AlphaNumeric, False)
 
         For Each lzLOBJ_Release In lzKeyedCollection
-            lstrCIReleaseDate = CDate(lzLOBJ_Release.Fields(mcstrProductReleaseDate).Value)
+            ldtReleaseDate = CDate(lzLOBJ_Release.Fields(mcstrProductReleaseDate).Value)
 
-            ' lstrAge starts at the default Date, so the first product always opens a header.
-            ' Because the list is sorted, each date gets exactly one header row.
-            If lstrCIReleaseDate <> lstrAge Then 'value has changed
+            ' ldtLastReleaseDate starts at the default Date, so the first product always opens a
+            ' header. Because the list is sorted, each date gets exactly one header row.
+            If ldtReleaseDate <> ldtLastReleaseDate Then 'value has changed
                 lstrLog.Append("<TR><TD bgcolor=#C9E9E9><FONT face=Arial>")
-                lstrLog.Append("<STRONG>" & lstrCIReleaseDate.ToString("d/M/yyyy") & "</STRONG>")
+                lstrLog.Append("<STRONG>" & ldtReleaseDate.ToString("d/M/yyyy") & "</STRONG>")
                 lstrLog.Append("</TD></TR>")
-                lstrAge = lstrCIReleaseDate
+                ldtLastReleaseDate = ldtReleaseDate
             End If
             ' Each product's rows are appended to the same builder. A failure above Warning
             ' abandons the whole report, and nothing is displayed.
             lintReturn = SpecificReleaseBreakdown.ReleaseReport(lzLOBJ_Release, lstrLog, True)
             If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.Warning Then
-                lintReturn = 12
-                Return lintReturn
+                Return 12
             End If
         Next
         lstrLog.Append("</TABLE>")
@@ -160,8 +156,7 @@ Public Class ReleaseSchedule
         If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.OK Then
             PropelSystems.Cimera.Controls.Form_ErrorDisplay.Display(lzErrorInfo)
             If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.Warning Then
-                lintReturn = 12
-                Return lintReturn
+                Return 12
             End If
         End If
 
