@@ -16,12 +16,12 @@ Public Class Form_Dashboard_IT_Dev4
 
   Public Shared Sub Display()
 
-    Dim ToInt As Integer
+    Dim iRtn As Integer
     Dim Dashboard As New Form_Dashboard_IT_Dev4
-    ToInt = Dashboard.Dashboard_Initialize
+    iRtn = Dashboard.Dashboard_Initialize
     ' Only a zero result shows the form; on failure the error has already been displayed, so the
     ' form is just dropped.
-    If ToInt = 0 Then
+    If iRtn = 0 Then
       Dashboard.Show()
     Else
       'Error has already been displayed

@@ -69,13 +69,13 @@ Public Class InfrastructureReport_Standard
 
 		Dim lzErrs As New ErrorInfo()
 		Dim llRow As Integer
-		Dim llNumRows As Integer = CimeraGlobal.gzSession.Query(lzQuery, lzRQPC, lzResults, Nothing, lzErrs)
+		Dim llRC As Integer = CimeraGlobal.gzSession.Query(lzQuery, lzRQPC, lzResults, Nothing, lzErrs)
 
 		' A nonzero result shows the collected errors; above 4 the report stops and returns 12
 		' without showing a grid.
-		If llNumRows > 0 Then
+		If llRC > 0 Then
 			Form_ErrorDisplay.Display(lzErrs)
-			If llNumRows > 4 Then Return 12
+			If llRC > 4 Then Return 12
 		End If
 		Application.DoEvents()
 

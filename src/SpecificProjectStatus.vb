@@ -71,7 +71,7 @@ Public Class SpecificProjectStatus
         'creates a status report for the given Projects, with the number of their open Risks and Issues
         'columns: Project ID, Title, Status, Project Manager, RAG Assessment, Open Risks, Current Issues
         Dim lintReturn As Integer
-        Dim lzProjectStatuses As Strings
+        Dim lzProjectIDs As Strings
         Dim lzOpenRiskIssueStatuses As Strings
 
         Dim lzCIQuery As CIQuery
@@ -89,22 +89,21 @@ Public Class SpecificProjectStatus
         Dim lzOpenStatus_QueryCondition As QueryCondition
 
         Dim lzHTMLReport As New HTMLReport
-        Dim lzProjects As LiveObjects
+        Dim lzOpenRisksAndIssues As LiveObjects
         Dim lzProject As NonVersionableCI
 
         lzHTMLReport.Title = "Project Status Report"
         lstrLog.Append("<TABLE WIDTH=100% BORDER=0>")
 
         'Project IDs
-        lzProjectStatuses = New Strings
-        ' This list holds the selected projects' ObjectIDs. It restricts links to those starting
-        ' from these projects.
+        lzProjectIDs = New Strings
+        ' It restricts links to those starting from these projects.
         For Each lzProject In rzProjectCIs
-            lzProjectStatuses.Add(lzProject.ObjectID)
+            lzProjectIDs.Add(lzProject.ObjectID)
         Next
 
         ' Matches forward risk and issue links whose first object is one of the selected projects.
-        lzSpecificProject_OLKObj1ID_QueryCondition = New QueryCondition("FLD:A$OLKObj1ID", QueryCondition.QueryOperator.IsInList, lzProjectStatuses)
+        lzSpecificProject_OLKObj1ID_QueryCondition = New QueryCondition("FLD:A$OLKObj1ID", QueryCondition.QueryOperator.IsInList, lzProjectIDs)
         lzProjectHasRiskIssue_OLKVLKID_QueryCondition = New QueryCondition("FLD:A$OLKVLKID", QueryCondition.QueryOperator.IsInList, New Strings("VLK:@PROJECT_HAS_RISK,VLK:@PROJECT_HAS_ISSUE"))
         lzOutput_OLKDir_QueryCondition = New QueryCondition("FLD:A$OLKDir", QueryCondition.QueryOperator.Equals, "F")
 
@@ -139,9 +138,9 @@ Public Class SpecificProjectStatus
 
         lzErrorInfo = New ErrorInfo()
 
-        ' lzProjects receives the open risk and issue CIs, and risks are looked up in it by ID
-        ' below.
-        lintReturn = gzSession.Query(lzCIQuery, lzProjects, lzErrorInfo)
+        ' lzOpenRisksAndIssues receives the open risk and issue CIs, and risks are looked up in it
+        ' by ID below.
+        lintReturn = gzSession.Query(lzCIQuery, lzOpenRisksAndIssues, lzErrorInfo)
         If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.OK Then
             PropelSystems.Cimera.Controls.Form_ErrorDisplay.Display(lzErrorInfo)
             If lintReturn > PropelSystems.Cimera.Common.Query.ge_QueryReturnCode.Warning Then
@@ -213,7 +212,7 @@ Public Class SpecificProjectStatus
             lzRiskLinks = lzResultCI.LinkSets.GetLinkTargets("VLK:@PROJECT_HAS_RISK:F")
             For Each lstrId As String In lzRiskLinks
                 Dim lzRisk As NonVersionableCI
-                lzRisk = lzProjects.GetNonVersionableCI(lstrId)
+                lzRisk = lzOpenRisksAndIssues.GetNonVersionableCI(lstrId)
                 If lzRisk Is Nothing Then Continue For
                 lintOpenRisks += 1
                 Dim lstrRiskImpactTIME As String
@@ -270,7 +269,7 @@ Public Class SpecificProjectStatus
             ' Counts the issue links whose issue is among the open ones fetched above.
             lintOpenIssues = 0
             For Each lstrId As String In lzResultCI.LinkSets.GetLinkTargets("VLK:@PROJECT_HAS_ISSUE:F")
-                If lzProjects.GetNonVersionableCI(lstrId) IsNot Nothing Then lintOpenIssues += 1
+                If lzOpenRisksAndIssues.GetNonVersionableCI(lstrId) IsNot Nothing Then lintOpenIssues += 1
             Next
             lstrLog.Append("<TD>" & lintOpenIssues & "</TD>")
             lstrLog.Append("</TR>")

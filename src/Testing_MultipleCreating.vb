@@ -87,12 +87,12 @@ Public Class Testing_MultipleCreating
                        GoTo ErrorReturn
                    End If
 
-                   Dim lstrInpdictionary As String
+                   Dim lstrName As String
                    ' The name joins "zz-", the month, day and time to the second, the run ID and
                    ' the loop counter. Items differ within a run and across runs, and both items
                    ' of a pair share the name.
-                   lstrInpdictionary = "zz-" & Format(Now, "MMdd HH mm ss") & "-" & lstrID & "-" & I
-                   lzPersonExternal.Fields(mcstrFLDCINAME).Value = lstrInpdictionary
+                   lstrName = "zz-" & Format(Now, "MMdd HH mm ss") & "-" & lstrID & "-" & I
+                   lzPersonExternal.Fields(mcstrFLDCINAME).Value = lstrName
 
                    ' The Person is created before the Company so that both ObjectIDs exist when
                    ' the link is made.
@@ -112,7 +112,7 @@ Public Class Testing_MultipleCreating
                        GoTo ErrorReturn
                    End If
 
-                   lzCompany.Fields(mcstrFLDCINAME).Value = lstrInpdictionary
+                   lzCompany.Fields(mcstrFLDCINAME).Value = lstrName
 
                    lintRC = gzSession.CreateCI(lzCompany, Nothing, rzErr)
                    If lintRC > 4 Then

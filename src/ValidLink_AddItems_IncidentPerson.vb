@@ -55,12 +55,12 @@ Public Class ValidLink_AddItems_IncidentPerson
 
 
         '* Get the Company Target Links
-        Dim gzLCILinkTargets As KeyList
+        Dim lzCompanyIDs As KeyList
         ' These linked Companies become the base items of the related query below.
-        gzLCILinkTargets = lzIncident.LinkSets.GetLinkTargets("VLK:@IRCUSTOMER:R")
+        lzCompanyIDs = lzIncident.LinkSets.GetLinkTargets("VLK:@IRCUSTOMER:R")
 
         '* If there are no Incident Customers linked, then 
-        If gzLCILinkTargets.Count = 0 Then
+        If lzCompanyIDs.Count = 0 Then
 
             ' With no customer company there is nothing to narrow by, so the user is told and
             ' the standard list is used.
@@ -86,7 +86,7 @@ Public Class ValidLink_AddItems_IncidentPerson
         Dim lzRelatedQueryError As New ErrorInfo
         Dim lzLiveObjColl As LiveObjects
 
-        lintRC = gzSession.GetItems(gzLCILinkTargets, ge_CIDetail.eDefaultDetail, ge_CIDetail.eNoCIDetail, ge_CIDetail.eNoCIDetail, lzRelQuery_Allowed_RelParamsColl, lzLiveObjColl, Nothing, lzRelatedQueryError)
+        lintRC = gzSession.GetItems(lzCompanyIDs, ge_CIDetail.eDefaultDetail, ge_CIDetail.eNoCIDetail, ge_CIDetail.eNoCIDetail, lzRelQuery_Allowed_RelParamsColl, lzLiveObjColl, Nothing, lzRelatedQueryError)
         ' Codes 1 to 4 show the message but keep whatever came back. Codes above 4 fall back
         ' to the standard list.
         If lintRC > 0 Then
