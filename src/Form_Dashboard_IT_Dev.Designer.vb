@@ -11,7 +11,6 @@ Partial Class Form_Dashboard_IT_Dev
         MyBase.Dispose(disposing)
     End Sub
 
-    Friend WithEvents ChartProjects_RAG_Status As PropelSystems.Cimera.Controls.ChartControl
     Friend WithEvents Chart_HardwareType As PropelSystems.Cimera.Controls.ChartControl
     Friend WithEvents Chart_HardwareLocation As PropelSystems.Cimera.Controls.ChartControl
     Friend WithEvents Chart_HardwareOwner As PropelSystems.Cimera.Controls.ChartControl

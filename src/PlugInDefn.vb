@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports System.Security.Cryptography
 Imports PropelSystems.Cimera.Common
 Imports PropelSystems.Cimera.Controls
 Imports PropelSystems.Cimera.UI

@@ -253,7 +253,6 @@ Public Class SendExistingEmail
 	Public Overloads Overrides Function Execute(ByVal rzCimeraObjects As CimeraObjects) As Integer
 
 		Dim i As Integer
-		Dim lngCount As Integer
 		Dim lngReturn As Integer
 		Dim strEmailOutID As String
 		Dim rzEmail_Out_CI As CIObject
@@ -282,8 +281,6 @@ Public Class SendExistingEmail
 		' CimeraObjects is indexed from 1 here. A per-item result above 4 stops the loop and
 		' returns that code, and items sent before it are not undone.
 		For i = 1 To rzCimeraObjects.Count
-
-			lngCount += 1
 
 			Dim rzItem As NonVersionableCI = rzCimeraObjects(i)
 			Dim strEmailAddress As String = SendEmailFromTemplate.GetEmailAddress(rzItem)

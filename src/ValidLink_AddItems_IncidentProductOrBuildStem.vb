@@ -57,7 +57,6 @@ Public Class ValidLink_AddItems_IncidentProductOrBuildStem
         lzCIQuery = New CIQuery(CIObject.CIObjectType.eCIStem, ge_CIDetail.eUser3, ge_CIDetail.eNoCIDetail, ge_CIDetail.eNoCIDetail, lzCIQueryCondition_TypeCondition)
 
         '****** Run the query
-        Dim lintCollCount As Integer
         Dim lzErr As ErrorInfo
         Dim lzLiveObjColl As LiveObjects
 

@@ -82,7 +82,6 @@ Public Class ValidLink_AddItems_ProblemOrTC_For_BuildOrProduct
         lzCIQuery = New Common.CIQuery(CIObject.CIObjectType.eCILive, ge_CIDetail.eNoCIDetail, ge_CIDetail.eUser3, ge_CIDetail.eUser1, New Common.QueryAND(lzCIQueryCondition_Type, lzCIQueryCondition_Status))
 
         '****** Run the query
-        Dim lintCollCount As Integer
         Dim lzErr As ErrorInfo
         Dim lzLiveObjColl As LiveObjects
 
