@@ -174,11 +174,10 @@ Public Class InfrastructureReport_Standard
 		lzRetVal.WhichRowsAreUsedWhenAutoResizingColumnWidths = ePerformAutoSizeType.UseAllDisplayedRowsIncludingFixed
 		lzRetVal.RowSizingAutoMaxLines = 2
 
-		Dim lzGC As GridColumn
-		lzGC = lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", "TYP:@NETWORKDEVICE", "Network Device")
-		lzGC = lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", "TYP:@OPER_ENV", "Environment")
-		lzGC = lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", mcstr_Software, "Installed Software")
-		lzGC = lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", mcstr_Location, mcstr_Location)
+		lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", "TYP:@NETWORKDEVICE", "Network Device")
+		lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", "TYP:@OPER_ENV", "Environment")
+		lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", mcstr_Software, "Installed Software")
+		lzRetVal.GridColumns.AddColumn("FLD:A$CINAME", mcstr_Location, mcstr_Location)
 
 		Return lzRetVal
 	End Function

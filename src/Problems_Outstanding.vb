@@ -156,20 +156,19 @@ Public Class Problems_Outstanding
         ' Auto-sized rows stop at two lines, although linked-item cells hold one line per item.
         oGridDefinition.RowSizingAutoMaxLines = 2
 
-        Dim oColumn As GridColumn
         ' Column order here is the display order. Keys must equal the ones used when cells are
         ' added in ProblemsOutstanding.
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:A$CINAME", "Reference")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:A@TITLE", "Title")
-        oColumn = oGridDefinition.GridColumns.AddColumn("VLK:@AFFBYPR:R", "Affected Items")
-        oColumn = oGridDefinition.GridColumns.AddColumn("VLK:@PRODUCT_RESOLVES_PROBLEM:R", "Problem planned for resolution in")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:O$CISTATUS", "Status")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:O$CIASSIGNEE", "Assignee")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:A@PROBLEMPRIORITY", "Priority")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:O@PR_RAISEDBY", "Problem Raised By")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:T@PR_FULLDESC", "Full Description")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:A$CICREATED", "Created")
-        oColumn = oGridDefinition.GridColumns.AddColumn("FLD:A$CIUPDATED", "Last Updated")
+        oGridDefinition.GridColumns.AddColumn("FLD:A$CINAME", "Reference")
+        oGridDefinition.GridColumns.AddColumn("FLD:A@TITLE", "Title")
+        oGridDefinition.GridColumns.AddColumn("VLK:@AFFBYPR:R", "Affected Items")
+        oGridDefinition.GridColumns.AddColumn("VLK:@PRODUCT_RESOLVES_PROBLEM:R", "Problem planned for resolution in")
+        oGridDefinition.GridColumns.AddColumn("FLD:O$CISTATUS", "Status")
+        oGridDefinition.GridColumns.AddColumn("FLD:O$CIASSIGNEE", "Assignee")
+        oGridDefinition.GridColumns.AddColumn("FLD:A@PROBLEMPRIORITY", "Priority")
+        oGridDefinition.GridColumns.AddColumn("FLD:O@PR_RAISEDBY", "Problem Raised By")
+        oGridDefinition.GridColumns.AddColumn("FLD:T@PR_FULLDESC", "Full Description")
+        oGridDefinition.GridColumns.AddColumn("FLD:A$CICREATED", "Created")
+        oGridDefinition.GridColumns.AddColumn("FLD:A$CIUPDATED", "Last Updated")
 
         Return oGridDefinition
 

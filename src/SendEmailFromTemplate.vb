@@ -54,7 +54,6 @@ Public Class SendEmailFromTemplate
 
         Try
             Dim zErr As ErrorInfo
-            Dim ziEmailTemplates As CIObject
             Dim intCounter As Integer
             Dim zqcTYPE As QueryCondition
             Dim zqcStatus As QueryCondition
@@ -80,15 +79,13 @@ Public Class SendEmailFromTemplate
                                             "SendEmail", True, _
                                             zliveSelectedEmailTemplates, Nothing)
 
+            ' Only the first selected template is used, even though the dialog allows several
+            ' to be picked.
             If Not zliveSelectedEmailTemplates Is Nothing AndAlso zliveSelectedEmailTemplates.Count >= 1 Then
-                ziEmailTemplates = zliveSelectedEmailTemplates.GetCIObject(1)
+                zEmailTemplateCIV = zliveSelectedEmailTemplates.GetCIObject(1)
             Else
                 Return PROC_FAILURE
             End If
-
-            ' Only the first selected template is used, even though the dialog allows several
-            ' to be picked.
-            zEmailTemplateCIV = ziEmailTemplates
 
             zfrmProgress.Initialise("Sending emails to " & rzCimeraObjects.Count & " items", "Sending Emails", True, FormStartPosition.WindowsDefaultLocation)
             ' Shows half a step before the first item so the bar moves at once. With 4 items
@@ -159,7 +156,6 @@ Public Class SendEmailFromTemplate
         Dim zstrFrom As String
         Dim zstrBody As String
         Dim zCINVItem As CIObject
-        Dim zstrRawTo As String
         Dim zstrTo As String
         Dim zEmailCI As CIObject
 
@@ -177,13 +173,12 @@ Public Class SendEmailFromTemplate
 
         ' The company address is preferred over the person address. An item with neither
         ' field, or with an empty value, stops here before any record is created.
-        zstrRawTo = GetEmailAddress(zCINVItem)
-        If zstrRawTo = "" Then
+        zstrTo = GetEmailAddress(zCINVItem)
+        If zstrTo = "" Then
             MsgBox("There is no Email Address specified for " & vbCrLf & gzSession.Cache.ResolveObjectReferences(zCINVItem.ToString), , Nothing)
             Return PROC_CANCELLED
         End If
 
-        zstrTo = zstrRawTo
         ' The prefix is joined with one space ahead of the template subject. For example,
         ' prefix "[REF-12]" and subject "Invoice" give "[REF-12] Invoice".
         If zCINVItem.Fields.Exists(mcstrFLDEmailSubjectPrefix) Then

@@ -145,7 +145,7 @@ Public Class SpecificReleaseBreakdown
         If zstrlstLF.Count > 0 Then
             zQCCIOBJID = New QueryCondition("FLD:A$CIOBJID", QueryCondition.QueryOperator.In, zstrlstLF)
             ' Fetches header detail only, the same level used when reading the release.
-            zCIQStatus = New CIQuery(CIObject.CIObjectType.NonVersionableCI, ge_CIDetail.Header, 0, 0, zQCCIOBJID)
+            zCIQStatus = New CIQuery(CIObject.CIObjectType.NonVersionableCI, ge_CIDetail.Header, ge_CIDetail.None, ge_CIDetail.None, zQCCIOBJID)
             zErr = New ErrorInfo
             intRet = gzSession.Query(zCIQStatus, zliveChangeCI, zErr)
             If intRet > RTN_SUCCESS Then

@@ -96,7 +96,7 @@ Public Class Testing_MultipleUpdating
 
                     ' Each pass saves every computer once, so 10 passes over 50 computers make
                     ' 500 updates.
-                    lintRC = gzSession.UpdateCI(CType(lzComputer, CIObject), Nothing, rzErr)
+                    lintRC = gzSession.UpdateCI(lzComputer, Nothing, rzErr)
                     If lintRC > 4 Then
                         UpdateEveryComputer = 12
                         GoTo ErrorReturn
