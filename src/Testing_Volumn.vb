@@ -65,7 +65,7 @@ Public Class Testing_MultipleQuery
 				Return 8
 			End If
 
-			frmProgress.Initialise("Querying " & CStr(n) & " times", PROGRESSTITLE, True, FormStartPosition.CenterScreen)
+			frmProgress.Initialise("Querying " & n & " times", PROGRESSTITLE, True, FormStartPosition.CenterScreen)
 
 			' Progress is i/n as a percentage, so pass 3 of 10 shows 30. The cancel check
 			' comes before the query, so a cancel skips the current pass.
@@ -194,7 +194,7 @@ Public Class Testing_MultipleGet
 				Return 8
 			End If
 
-			frmProgress.Initialise("Getting item " & strInput_CI & "  " & CStr(n) & " times", PROGRESSTITLE, True, FormStartPosition.CenterScreen)
+			frmProgress.Initialise("Getting item " & strInput_CI & "  " & n & " times", PROGRESSTITLE, True, FormStartPosition.CenterScreen)
 
 			For i = 1 To n
 				' Update the progress display/control to indicate the new percentage complete
