@@ -109,7 +109,7 @@ Public Class SpecificEnvironmentCompositionReport
                 If liRC > 4 Then Return 12
             End If
 
-            Dim lzSoftwareIDs As New Strings
+            Dim lzSoftwareNames As New Strings
 
             For liCount As Integer = 1 To lzLOs.Count
                 Dim lzLO As NonVersionableCI = lzLOs.GetNonVersionableCI(liCount)
@@ -134,7 +134,7 @@ Public Class SpecificEnvironmentCompositionReport
                         ' Entries are resolved display strings, not IDs, so two items that display
                         ' alike merge. Example: device A hosts X and Y, device B hosts Y and Z, so
                         ' the summary shows X, Y, Z with a count of 3.
-                        lzSoftwareIDs.AddIfNotPresent(lzSWLinks)
+                        lzSoftwareNames.AddIfNotPresent(lzSWLinks)
                         For Each lsSWLink As String In lzSWLinks
                             rzHTML.Append("<TR><TD>")
                             rzHTML.Append(lsSWLink)
@@ -149,13 +149,13 @@ Public Class SpecificEnvironmentCompositionReport
             Next
             ' The summary appears only when some computer hosts software. If every computer shows
             ' "None", no summary row is written.
-            If lzSoftwareIDs.Count > 0 Then
+            If lzSoftwareNames.Count > 0 Then
                 rzHTML.Append("<TR BGCOLOR=#ECC8EC><TD><STRONG>")
-                rzHTML.Append("All software installed in Environment '" & lsEnvironmentName & "' (" & lzSoftwareIDs.Count.ToString() & " items)")
+                rzHTML.Append("All software installed in Environment '" & lsEnvironmentName & "' (" & lzSoftwareNames.Count.ToString() & " items)")
                 rzHTML.Append("</STRONG></TD></TR>")
                 ' Sorted again because the merge order follows the device order.
-                lzSoftwareIDs.Sort()
-                For Each lsSWLink As String In lzSoftwareIDs
+                lzSoftwareNames.Sort()
+                For Each lsSWLink As String In lzSoftwareNames
                     rzHTML.Append("<TR><TD>")
                     rzHTML.Append(lsSWLink)
                     rzHTML.Append("</TD></TR>")

@@ -72,8 +72,8 @@ Public Class Problems_Outstanding
         Dim oDataRow As GridDataRow
         Dim zLinkedItemsSublist As KeyList
         Dim zLinkedItemsSublistToString As Strings
-        Dim oOutstandingProblemItems As KeyList
-        Dim oOutstandingProblemItemsToString As Strings
+        Dim oPlannedReleases As KeyList
+        Dim oPlannedReleasesToString As Strings
         Dim oNVCIProblem As NonVersionableCI
 
         For iIndex As Integer = 1 To oLiveObjects.Count
@@ -83,9 +83,9 @@ Public Class Problems_Outstanding
             zLinkedItemsSublist = New KeyList
             zLinkedItemsSublistToString = New Strings
             CommonFunctions_GetLinkedItems(oNVCIProblem.LinkSets, "VLK:@AFFBYPR:R", zLinkedItemsSublist, zLinkedItemsSublistToString)
-            oOutstandingProblemItems = New KeyList
-            oOutstandingProblemItemsToString = New Strings
-            CommonFunctions_GetLinkedItems(oNVCIProblem.LinkSets, "VLK:@PRODUCT_RESOLVES_PROBLEM:R", oOutstandingProblemItems, oOutstandingProblemItemsToString)
+            oPlannedReleases = New KeyList
+            oPlannedReleasesToString = New Strings
+            CommonFunctions_GetLinkedItems(oNVCIProblem.LinkSets, "VLK:@PRODUCT_RESOLVES_PROBLEM:R", oPlannedReleases, oPlannedReleasesToString)
 
             ' Cells are added in a different order from the columns in SetUpGridDefinition. Each
             ' cell names its column key, and those keys must match.
@@ -103,7 +103,7 @@ Public Class Problems_Outstanding
             ' The display text is one sorted name per line, while the key list keeps link order,
             ' so the nth name need not belong to the nth key.
             oDataRow.AddCell_ItemLookup("VLK:@AFFBYPR:R", zLinkedItemsSublistToString.ToStringCRLF(), zLinkedItemsSublist.ToString()) 'Affected Items
-            oDataRow.AddCell_ItemLookup("VLK:@PRODUCT_RESOLVES_PROBLEM:R", oOutstandingProblemItemsToString.ToStringCRLF(), oOutstandingProblemItems.ToString())
+            oDataRow.AddCell_ItemLookup("VLK:@PRODUCT_RESOLVES_PROBLEM:R", oPlannedReleasesToString.ToStringCRLF(), oPlannedReleases.ToString())
 
         Next
 

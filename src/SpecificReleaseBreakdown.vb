@@ -131,11 +131,11 @@ Public Class SpecificReleaseBreakdown
         Dim intRet As Integer
         Dim zstrLinksFromRelease As String
         Dim zstrlstLF As Strings
-        Dim zCIQStatus As CIQuery
+        Dim zCIQChanges As CIQuery
         Dim zErr As ErrorInfo
         Dim zQCCIOBJID As QueryCondition
         Dim zliveChangeCI As LiveObjects
-        Dim zlinkToChange As CILink
+        Dim zlinkToDriver As CILink
         Dim zNVCIChange As NonVersionableCI
 
         ' The changes are the targets of this link set on the release.
@@ -145,9 +145,9 @@ Public Class SpecificReleaseBreakdown
         If zstrlstLF.Count > 0 Then
             zQCCIOBJID = New QueryCondition("FLD:A$CIOBJID", QueryCondition.QueryOperator.In, zstrlstLF)
             ' Fetches header detail only, the same level used when reading the release.
-            zCIQStatus = New CIQuery(CIObject.CIObjectType.NonVersionableCI, ge_CIDetail.Header, ge_CIDetail.None, ge_CIDetail.None, zQCCIOBJID)
+            zCIQChanges = New CIQuery(CIObject.CIObjectType.NonVersionableCI, ge_CIDetail.Header, ge_CIDetail.None, ge_CIDetail.None, zQCCIOBJID)
             zErr = New ErrorInfo
-            intRet = gzSession.Query(zCIQStatus, zliveChangeCI, zErr)
+            intRet = gzSession.Query(zCIQChanges, zliveChangeCI, zErr)
             If intRet > RTN_SUCCESS Then
                 Call Form_ErrorDisplay.Display(zErr)
                 If intRet > RTN_WARNING Then
@@ -162,11 +162,11 @@ Public Class SpecificReleaseBreakdown
                 rzHTML.Append(gzSession.Cache.ResolveObjectReferences(zNVCIChange.ToString))
                 ' Only the first VLK:@ERDRIVER:R link is shown in the second column. A change
                 ' without one gets no second cell.
-                zlinkToChange = zNVCIChange.LinkSets.GetFirstLink("VLK:@ERDRIVER:R")
-                If (Not zlinkToChange Is Nothing) Then
-                    Dim zstrResolvedTarget As String = gzSession.Cache.GetCimeraObject(zlinkToChange.TargetObjectID).ToString
+                zlinkToDriver = zNVCIChange.LinkSets.GetFirstLink("VLK:@ERDRIVER:R")
+                If (Not zlinkToDriver Is Nothing) Then
+                    Dim zstrDriverRef As String = gzSession.Cache.GetCimeraObject(zlinkToDriver.TargetObjectID).ToString
                     rzHTML.Append("</TD><TD><FONT COLOR=#606060>")
-                    rzHTML.Append(gzSession.Cache.ResolveObjectReferences(zstrResolvedTarget))
+                    rzHTML.Append(gzSession.Cache.ResolveObjectReferences(zstrDriverRef))
                     rzHTML.Append("</FONT><br>")
                 End If
 
